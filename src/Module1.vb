@@ -66,6 +66,7 @@ Sub RestaurarArquivoSerializado(ByVal arquivo As String)
 End Sub
 
 Sub Main()
+    SalvarArquivoSerializado()
     RestaurarArquivoSerializado("artigoInfo.txt")
     Console.WriteLine("Arquivo serializado com sucesso.")
     Console.ReadLine()

@@ -14,6 +14,18 @@ Public Class Module1Tests
     End Function
 
     <Fact>
+    Public Sub MainSalvaERestauraOsTresArtigos()
+        Dim pasta As String = PastaVazia()
+        Dim saida As New StringWriter()
+        Console.SetOut(saida)
+        Module1.Main()
+        Assert.Contains("Serializando objetos artigo no. 1", saida.ToString())
+        Assert.Contains("Serializando objetos II artigo no. 2", saida.ToString())
+        Assert.Contains("Serializando DataSet artigo no. 3", saida.ToString())
+        Assert.True(File.Exists(Path.Combine(pasta, "artigoInfo.txt")))
+    End Sub
+
+    <Fact>
     Public Sub RestaurarRecusaTipoNaoPermitido()
         PastaVazia()
         Using gravar As New FileStream("outro.bin", FileMode.Create)
