@@ -53,8 +53,12 @@ Sub RestaurarArquivoSerializado(ByVal arquivo As String)
     Dim ler As Object = New FileStream(arquivo, FileMode.Open)
     Dim serFormatBin As New BinaryFormatter
     serFormatBin.Binder = New ArtigoBinder()
-    Dim arrEx As ArrayList = serFormatBin.Deserialize(ler)
-    ler.close()
+    Dim arrEx As ArrayList
+    Try
+        arrEx = serFormatBin.Deserialize(ler)
+    Finally
+        ler.close()
+    End Try
 
     ' Each element is converted to Exemplo; a list item of another allowed type would throw here.
     For Each ex As Exemplo In arrEx
