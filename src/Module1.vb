@@ -50,14 +50,14 @@ Sub SalvarArquivoSerializado()
 End Sub
 
 Sub RestaurarArquivoSerializado(ByVal arquivo As String)
-    Dim ler As Object = New FileStream(arquivo, FileMode.Open)
+    Dim ler As New FileStream(arquivo, FileMode.Open)
     Dim serFormatBin As New BinaryFormatter
     serFormatBin.Binder = New ArtigoBinder()
     Dim arrEx As ArrayList
     Try
         arrEx = serFormatBin.Deserialize(ler)
     Finally
-        ler.close()
+        ler.Close()
     End Try
 
     ' Each element is converted to Exemplo; a list item of another allowed type would throw here.
