@@ -50,15 +50,12 @@ Sub SalvarArquivoSerializado()
 End Sub
 
 Sub RestaurarArquivoSerializado(ByVal arquivo As String)
-    Dim ler As New FileStream(arquivo, FileMode.Open)
     Dim serFormatBin As New BinaryFormatter
     serFormatBin.Binder = New ArtigoBinder()
     Dim arrEx As ArrayList
-    Try
+    Using ler As New FileStream(arquivo, FileMode.Open)
         arrEx = serFormatBin.Deserialize(ler)
-    Finally
-        ler.Close()
-    End Try
+    End Using
 
     ' Each element is converted to Exemplo; a list item of another allowed type would throw here.
     For Each ex As Exemplo In arrEx
